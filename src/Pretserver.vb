@@ -9,13 +9,6 @@ Imports System.Data.OleDb
 
 Module Pretserver
     Public Sub Main()
-        Dim server As TcpListener
-        Dim test As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "%")
-        Dim stfincutonoton As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "B1")
-        Dim stfincutoffoton As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "B0")
-        Dim errstring As Byte()
-        Dim tcpClient As New TcpClient
-        Dim pret As Double = 0
         Dim f As New RegForm
         Dim conn As New OleDbConnection("Provider=VFPOLEDB.1;Data Source=" & My.Settings.PathDB & ";")
 
@@ -28,6 +21,20 @@ Module Pretserver
         If f.ValidateRegkey(My.Settings.regkey.Trim, f.StringMD5(My.Settings.Port.ToString & f.MacAddress)) <> True Then
             Exit Sub
         End If
+
+        Serve(conn)
+    End Sub
+    ''' <summary>
+    ''' Listens for the price checker and answers each code it sends with the item from conn.
+    ''' </summary>
+    Public Sub Serve(ByVal conn As OleDbConnection)
+        Dim server As TcpListener
+        Dim test As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "%")
+        Dim stfincutonoton As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "B1")
+        Dim stfincutoffoton As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "B0")
+        Dim errstring As Byte()
+        Dim tcpClient As New TcpClient
+        Dim pret As Double = 0
 
         conn.Open()
 
