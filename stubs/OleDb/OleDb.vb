@@ -15,8 +15,11 @@ Namespace System.Data.OleDb
             Connection = New SqliteConnection("Data Source=" & builder("Data Source").ToString)
         End Sub
 
-        Public Sub Open()
+        Shared Sub New()
             SqliteFunction.RegisterFunction(GetType(AllTrim))
+        End Sub
+
+        Public Sub Open()
             Connection.Open()
         End Sub
 
