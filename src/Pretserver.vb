@@ -56,7 +56,7 @@ Module Pretserver
             Dim data As String = Nothing
 
             ' Enter the listening loop.
-            tcpClient = server.AcceptTcpClient()
+Accept:     tcpClient = server.AcceptTcpClient()
             System.Console.Write("Connected" & ChrW(13) & ChrW(10))
 
             Do
@@ -155,8 +155,12 @@ Leave:          Dim stream As NetworkStream = tcpClient.GetStream()
                 End If
 
             Loop
+        Catch ex As IOException
+            ' The checker dropped the connection while it was read or answered: wait for the next one.
+            tcpClient.Close()
+            GoTo Accept
         Catch ex As SocketException
-            ' Only socket errors are caught here; the database connection is closed with the
+            ' Any other socket error ends the serving; the database connection is closed with the
             ' client.
             If tcpClient.Connected = True Then
                 tcpClient.Close()

@@ -78,4 +78,17 @@ Public Class PriceLookupTests
             Assert.Equal(-1, first.GetStream().ReadByte())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CheckerThatResetsBeforeItsReplyLeavesTheServerServing()
+        Using first As TcpClient = Connect()
+            Ask(first, "R1", 5)
+            first.LingerState = New LingerOption(True, 0)
+            first.GetStream().Write(Encoding.ASCII.GetBytes("R1"), 0, 2)
+        End Using
+        Thread.Sleep(500)
+        Using second As TcpClient = Connect()
+            Assert.EndsWith("Cod: R1" & vbCr, Ask(second, "R1", 5))
+        End Using
+    End Sub
 End Class
