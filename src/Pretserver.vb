@@ -44,8 +44,9 @@ Module Pretserver
             Dim localIP As IPAddress
             Dim host As IPHostEntry = Dns.GetHostEntry(Dns.GetHostName)
             Dim IPlist() As IPAddress = host.AddressList
-            ' The listener binds only to the first address the host name resolves to.
-            localIP = IPlist(0)
+            ' The listener binds only to the first IPv4 address the host name resolves to, where the
+            ' terminals connect; with none it takes the first address.
+            localIP = If(Array.Find(IPlist, Function(ip) ip.AddressFamily = AddressFamily.InterNetwork), IPlist(0))
             server = New TcpListener(localIP, port)
 
             ' Start listening for client requests.
