@@ -29,9 +29,8 @@ Module Pretserver
     ''' </summary>
     Public Sub Serve(ByVal conn As OleDbConnection)
         Dim server As TcpListener
-        Dim test As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "%")
-        Dim stfincutonoton As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "B1")
-        Dim stfincutoffoton As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "B0")
+        Dim clearScreen As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "%")
+        Dim fontSize0 As Byte() = Encoding.ASCII.GetBytes(Chr(27) & "B0")
         Dim errstring As Byte()
         Dim tcpClient As New TcpClient
         Dim pret As Double = 0
@@ -125,23 +124,23 @@ Leave:          Dim stream As NetworkStream = tcpClient.GetStream()
                         ' value is not needed here.
                         padc(randf1, 20)
                         padc(randf2, 20)
-                        Dim test1 As Byte() = Encoding.ASCII.GetBytes(randf1 & ChrW(13))
-                        Dim test2 As Byte() = Encoding.ASCII.GetBytes(randf2 & ChrW(13))
-                        Dim test3 As Byte() = Encoding.ASCII.GetBytes(My.Settings.prefrand3 & rdr.Item("rand3").ToString.Trim & ChrW(13))
-                        Dim test4 As Byte() = Encoding.ASCII.GetBytes(My.Settings.prefrand4 & pret.ToString.Trim & ChrW(13))
-                        Dim test5 As Byte() = Encoding.ASCII.GetBytes(My.Settings.Prefrand5 & rdr.Item("barcode").ToString.Trim & ChrW(13))
+                        Dim line1 As Byte() = Encoding.ASCII.GetBytes(randf1 & ChrW(13))
+                        Dim line2 As Byte() = Encoding.ASCII.GetBytes(randf2 & ChrW(13))
+                        Dim line3 As Byte() = Encoding.ASCII.GetBytes(My.Settings.prefrand3 & rdr.Item("rand3").ToString.Trim & ChrW(13))
+                        Dim line4 As Byte() = Encoding.ASCII.GetBytes(My.Settings.prefrand4 & pret.ToString.Trim & ChrW(13))
+                        Dim line5 As Byte() = Encoding.ASCII.GetBytes(My.Settings.Prefrand5 & rdr.Item("barcode").ToString.Trim & ChrW(13))
                         ' The control sequences go first, then the five lines, each ending in CR.
-                        stream.Write(stfincutoffoton, 0, stfincutoffoton.Length)
-                        stream.Write(test, 0, test.Length)
-                        stream.Write(test1, 0, test1.Length)
-                        stream.Write(test2, 0, test2.Length)
+                        stream.Write(fontSize0, 0, fontSize0.Length)
+                        stream.Write(clearScreen, 0, clearScreen.Length)
+                        stream.Write(line1, 0, line1.Length)
+                        stream.Write(line2, 0, line2.Length)
 
-                        stream.Write(test3, 0, test3.Length)
-                        stream.Write(test4, 0, test4.Length)
-                        stream.Write(test5, 0, test5.Length)
+                        stream.Write(line3, 0, line3.Length)
+                        stream.Write(line4, 0, line4.Length)
+                        stream.Write(line5, 0, line5.Length)
 
                     Else
-                        stream.Write(test, 0, test.Length)
+                        stream.Write(clearScreen, 0, clearScreen.Length)
                         ' Sent when no row matches the code.
                         errstring = System.Text.Encoding.ASCII.GetBytes(Chr(27) & "B1" & Chr(27) & Chr(46) & Chr(52) & "Cod inexistent! " & Chr(3) & ChrW(13))
                         stream.Write(errstring, 0, errstring.Length)
