@@ -65,7 +65,6 @@ Accept:     tcpClient = server.AcceptTcpClient()
                 ' You could also user server.AcceptSocket() here.
                 If server.Pending = True Then
                     tcpClient.Close()
-                    tcpClient = New TcpClient
                     tcpClient = server.AcceptTcpClient()
                     System.Console.Write("Connected" & ChrW(13) & ChrW(10))
                 End If
@@ -75,7 +74,7 @@ Accept:     tcpClient = server.AcceptTcpClient()
                 ' Get a stream object for reading and writing
 Leave:          Dim stream As NetworkStream = tcpClient.GetStream()
 
-                Dim i As New Integer
+                Dim i As Integer
                 stream.ReadTimeout = 1000
                 If stream.DataAvailable = True Then
                     ' One read of up to 1025 bytes is taken as a whole barcode.
@@ -93,7 +92,7 @@ Leave:          Dim stream As NetworkStream = tcpClient.GetStream()
                     ' OleDb binds "?" by position, so this value fills the placeholder appended
                     ' after commsql. The text was uppercased first, so both "F" and "f" are
                     ' removed before trimming.
-                    comm.Parameters.AddWithValue("?", data.ToString.Replace("F", "").Trim)
+                    comm.Parameters.AddWithValue("?", data.Replace("F", "").Trim)
                     Dim rdr As OleDbDataReader
                     rdr = comm.ExecuteReader()
 
