@@ -72,7 +72,7 @@ Accept:     tcpClient = server.AcceptTcpClient()
                 data = Nothing
 
                 ' Get a stream object for reading and writing
-Leave:          Dim stream As NetworkStream = tcpClient.GetStream()
+ReadNext:       Dim stream As NetworkStream = tcpClient.GetStream()
 
                 Dim i As Integer
                 stream.ReadTimeout = 1000
@@ -150,7 +150,7 @@ Leave:          Dim stream As NetworkStream = tcpClient.GetStream()
                 End If
 
                 If count <= 1000 Then
-                    GoTo Leave
+                    GoTo ReadNext
                 End If
 
             Loop
